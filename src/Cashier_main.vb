@@ -24,8 +24,9 @@ Module Cashier_main
         ' data must already be URL-encoded; an error status makes GetResponse throw.
         Dim request As HttpWebRequest = HttpWebRequest.Create(url & "?" & data)
         request.Method = "GET"
-        Dim sr As New StreamReader(request.GetResponse().GetResponseStream())
-        Return sr.ReadToEnd()
+        Using sr As New StreamReader(request.GetResponse().GetResponseStream())
+            Return sr.ReadToEnd()
+        End Using
     End Function
 
     Function PostData(ByVal url As String, ByVal data As String) As String
@@ -43,13 +44,14 @@ Module Cashier_main
         Dim writer As Stream = request.GetRequestStream()
         writer.Write(bys_post, 0, bys_post.Length)
         writer.Close()
-        Dim sr As New StreamReader(request.GetResponse().GetResponseStream())
-        Return sr.ReadToEnd()
+        Using sr As New StreamReader(request.GetResponse().GetResponseStream())
+            Return sr.ReadToEnd()
+        End Using
     End Function
 
     Function IfOnline() As Boolean
         ' A host that blocks ping reads as offline even if HTTP to it works.
-        If My.Computer.Network.Ping("api.pridelor.net") Then
+        If My.Computer.Network.Ping(GetINI("System", "ping_host", "api.pridelor.net")) Then
             Return True
         Else
             Return False
