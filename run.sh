@@ -2,7 +2,7 @@
 # ./run.sh test   installs what this machine lacks, builds, and runs the tests under Xvfb
 # ./run.sh start [VERSION UPTIME URL]   builds, starts the stand-in server (which answers the
 #                 update check with VERSION, UPTIME and URL when given) and then the program
-set -e
+set -eo pipefail
 cd "$(dirname "$0")"
 PORT=${PAYCODE_PORT:-8765}
 OUT=src/bin/Debug/net48

@@ -82,7 +82,7 @@ Module PaycodeServer
                 answer = Json("status", 1, "auth_code", loginAuth(last))
             ElseIf path.StartsWith("/phone/settle/") AndAlso parts.Length = 4 AndAlso orders.ContainsKey(parts(2)) AndAlso Array.IndexOf(tradeStates, last) >= 0 Then
                 orders(parts(2))(2) = last
-                answer = Json("status", 1, "trade_status", last)
+                answer = Json("status", 1, "trade_status", last, "money", orders(parts(2))(1))
             ElseIf path = "/oauth/2.0/token" Then
                 If form("grant_type") <> "client_credentials" OrElse form("client_id") = "" OrElse form("client_secret") = "" Then
                     context.Response.StatusCode = 401

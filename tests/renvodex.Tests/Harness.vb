@@ -43,6 +43,8 @@ Public Module Harness
             "ping_host=127.0.0.1" & vbLf & "api_base=http://127.0.0.1:" & serverPort & "/index.php/api/" & vbLf)
         Dim form As New Form1(), loaded As Boolean
         AddHandler form.PictureBox2.LoadCompleted, Sub() loaded = True
+        ' Mono's NotifyIcon does not join the form's components, so it is disposed with the form here.
+        AddHandler form.Disposed, Sub() form.NotifyIcon1.Dispose()
         form.Show()
         Assert.True(Pump(Function() loaded))
         Return form
