@@ -37,9 +37,10 @@ Public Module Harness
         Loop
     End Function
 
-    ' Writes setting.ini beside the program and opens Form1 on it, as the program does at its start.
+    ' Writes setting.ini beside the program (unless sound is Nothing: then it stays) and opens Form1 on
+    ' it, as the program does at its start.
     Public Function Open(Optional sound As String = "False", Optional close As String = "close", Optional serverPort As Integer = Port) As Form1
-        File.WriteAllText(Application.StartupPath & "/setting.ini", "[System]" & vbLf & "sound=" & sound & vbLf & "close_action=" & close & vbLf &
+        If sound IsNot Nothing Then File.WriteAllText(Application.StartupPath & "/setting.ini", "[System]" & vbLf & "sound=" & sound & vbLf & "close_action=" & close & vbLf &
             "ping_host=127.0.0.1" & vbLf & "api_base=http://127.0.0.1:" & serverPort & "/index.php/api/" & vbLf)
         Dim form As New Form1(), loaded As Boolean
         AddHandler form.PictureBox2.LoadCompleted, Sub() loaded = True
