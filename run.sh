@@ -10,7 +10,7 @@ TESTS=tests/renvodex.Tests/bin/Debug/net48
 export MONO_IOMAP=all PATH="$PWD/stubs:$PATH"
 
 install() {
-    local packages="mono-devel libmono-system-windows-forms4.0-cil xvfb espeak-ng gcc fonts-wqy-zenhei"
+    local packages="mono-devel libmono-system-windows-forms4.0-cil xvfb openbox espeak-ng gcc fonts-wqy-zenhei"
     dpkg -s $packages > /dev/null 2>&1 ||
         { apt-get update && DEBIAN_FRONTEND=noninteractive apt-get install -y $packages; }
 }
@@ -28,7 +28,7 @@ test)
     build tests/renvodex.Tests "$TESTS"
     cd "$TESTS"
     status=0
-    TMPDIR=$(mktemp -d) xvfb-run -a mono xunit.console.exe renvodex.Tests.dll -parallel none -noshadow | tee test.log || status=$?
+    TMPDIR=$(mktemp -d) xvfb-run -a sh -c 'openbox & mono xunit.console.exe renvodex.Tests.dll -parallel none -noshadow' | tee test.log || status=$?
     sed -n 's/.*Total: \([0-9]*\), Errors: \([0-9]*\), Failed: \([0-9]*\), Skipped: \([0-9]*\).*/echo $((\1-\3-\4)) passed, $((\2+\3)) failed, \4 skipped/p' test.log | sh
     exit $status
     ;;

@@ -83,7 +83,7 @@ Public Module Harness
         Raise(box, "OnKeyPress", New KeyPressEventArgs(ChrW(13)))
     End Sub
 
-    ' Answers the next message box with the button whose DialogResult is given; returns its text.
+    ' Answers the next message box with the button named by the answer; returns the box's text.
     Public Function AnswerMessageBox(action As Action, Optional answer As DialogResult = DialogResult.OK) As String
         Dim seen As String = Nothing
         Dim watcher As New Timer() With {.Interval = 100}
@@ -91,7 +91,7 @@ Public Module Harness
                                      For Each box As Form In Application.OpenForms
                                          If box.GetType().Name <> "MessageBoxForm" Then Continue For
                                          seen = String.Join(" ", box.GetType().GetFields(BindingFlags.Instance Or BindingFlags.NonPublic).Where(Function(f) f.FieldType Is GetType(String)).Select(Function(f) f.GetValue(box)))
-                                         box.Controls.OfType(Of Button)().First(Function(b) b.DialogResult = answer).PerformClick()
+                                         box.Controls.OfType(Of Button)().First(Function(b) b.Text.Replace("&", "") = answer.ToString()).PerformClick()
                                          watcher.Stop()
                                          Exit For
                                      Next
