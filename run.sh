@@ -27,9 +27,10 @@ test)
     install
     build tests/renvodex.Tests "$TESTS"
     cd "$TESTS"
-    status=0
-    TMPDIR=$(mktemp -d) xvfb-run -a sh -c 'openbox & mono xunit.console.exe renvodex.Tests.dll -parallel none -noshadow' | tee test.log || status=$?
+    status=0 tmp=$(mktemp -d)
+    TMPDIR=$tmp xvfb-run -a sh -c 'openbox & mono xunit.console.exe renvodex.Tests.dll -parallel none -noshadow' | tee test.log || status=$?
     sed -n 's/.*Total: \([0-9]*\), Errors: \([0-9]*\), Failed: \([0-9]*\), Skipped: \([0-9]*\).*/echo $((\1-\3-\4)) passed, $((\2+\3)) failed, \4 skipped/p' test.log | sh
+    rm -rf "$tmp"
     exit $status
     ;;
 start)
