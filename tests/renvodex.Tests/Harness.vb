@@ -83,6 +83,13 @@ Public Module Harness
         Raise(box, "OnKeyPress", New KeyPressEventArgs(ChrW(13)))
     End Sub
 
+    ' Types the amount and the pay code and presses Enter in the pay-code box.
+    Public Sub Charge(form As Form1, money As String, payCode As String)
+        form.money.Text = money
+        form.paycode.Text = payCode
+        PressEnter(form.paycode)
+    End Sub
+
     ' Answers the next message box with the button named by the answer; returns the box's text.
     Public Function AnswerMessageBox(action As Action, Optional answer As DialogResult = DialogResult.OK) As String
         Dim seen As String = Nothing

@@ -6,13 +6,6 @@ Public Class PaymentTests
         Return CType(form.PictureBox1.Image, Bitmap).GetPixel(0, 0) = picture.GetPixel(0, 0)
     End Function
 
-    ' Types the amount and the pay code and presses Enter in the pay-code box.
-    Private Shared Sub Charge(form As Form1, money As String, payCode As String)
-        form.money.Text = money
-        form.paycode.Text = payCode
-        PressEnter(form.paycode)
-    End Sub
-
     <Fact>
     Sub BadAmountOrEmptyPayCodeReturnsFocusAndPostsNothing()
         Using form = Login(Open())

@@ -13,9 +13,7 @@ Public Class VoiceAndMenuTests
 
     ' A refused order: its reason is the result that is spoken.
     Private Shared Sub Refuse(form As Form1)
-        form.money.Text = "1"
-        form.paycode.Text = "12ab"
-        PressEnter(form.paycode)
+        Charge(form, "1", "12ab")
     End Sub
 
     Private Function Plays() As Integer
