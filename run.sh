@@ -43,6 +43,7 @@ start)
         sed "s/PORT/$PORT/" stubs/baidu-redirect.config >> "$OUT/renvodex.exe.config"
         echo '</configuration>' >> "$OUT/renvodex.exe.config"
     }
+    sed -i "s#\(baidu_redirect\" value=\"http://127.0.0.1:\)[0-9]*#\1$PORT#" "$OUT/renvodex.exe.config"
     [ -e "$OUT/setting.ini" ] || printf '[System]\nping_host=127.0.0.1\n' > "$OUT/setting.ini"
     sed -i "/^api_base=/d; s#^\[System\]#&\napi_base=http://127.0.0.1:$PORT/index.php/api/#" "$OUT/setting.ini"
     mono stubs/PaycodeServer/bin/Debug/net48/PaycodeServer.exe "$PORT" "${@:2}" &
