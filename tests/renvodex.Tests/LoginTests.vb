@@ -1,3 +1,5 @@
+Imports System.IO
+
 <Collection("Form1")>
 Public Class LoginTests
     <Fact>
@@ -10,6 +12,17 @@ Public Class LoginTests
             Assert.Equal(32, login_code.Length)
             Assert.EndsWith("/Wxapp/get_login_qrcode/login_code/" & login_code, form.PictureBox2.ImageLocation)
             Assert.True(form.Timer2.Enabled AndAlso form.Timer3.Enabled)
+        End Using
+    End Sub
+
+    <Fact>
+    Sub OfflineStartWarnsAndEndsWithTheTrayIconHidden()
+        File.WriteAllText(Application.StartupPath & "/setting.ini", "[System]" & vbLf & "ping_host=198.51.100.7" & vbLf)
+        Using form As New Form1()
+            AddHandler form.Disposed, Sub() form.NotifyIcon1.Dispose()
+            Assert.Contains("无法连接到远程服务器", AnswerMessageBox(Sub() form.Show()))
+            Assert.False(form.NotifyIcon1.Visible)
+            Assert.True(form.IsDisposed)
         End Using
     End Sub
 
