@@ -63,7 +63,7 @@ Module Cashier_main
         Dim lngBase As Integer
         ' Zero or negative lengths give an empty string.
         If lngNum <= 0 Then Return ""
-        lngBase = Len("0123456789ABCDEFGHIJKLMNOPQRSTUVWXYZabcdefghijklmnopqrstuvwxyz") - 1
+        lngBase = Len("0123456789ABCDEFGHIJKLMNOPQRSTUVWXYZabcdefghijklmnopqrstuvwxyz")
         Randomize()
         Dim lngRand As Integer
         Dim strRand As String = ""
