@@ -78,7 +78,7 @@ Module Cashier_main
         Return System.IO.Path.GetTempPath & "RenvoDex\"
     End Function
 
-    Public Function GetINI(ByVal Section As String, ByVal AppName As String, ByVal lpDefault As String) As String
+    Public Function GetINI(ByVal Section As String, ByVal KeyName As String, ByVal lpDefault As String) As String
         Dim sRead As String
         ' LSet pads to 256 characters so the API has a writable buffer; longer values come back
         ' cut to 255 characters.
@@ -87,14 +87,14 @@ Module Cashier_main
         nLength = Len(sRead)
         ' The settings file is read from the program's own folder, and lpDefault comes back when
         ' the key is missing.
-        GetPrivateProfileString(Section, AppName, lpDefault, sRead, nLength, Application.StartupPath & "/setting.ini")
+        GetPrivateProfileString(Section, KeyName, lpDefault, sRead, nLength, Application.StartupPath & "/setting.ini")
         ' The API ends the value with a null character, and everything from it onward is padding.
         GetINI = Left(sRead, InStr(sRead, vbNullChar) - 1)
     End Function
 
-    Public Function WriteINI(ByVal Section As String, ByVal AppName As String, ByVal lpDefault As String) As Long
+    Public Function WriteINI(ByVal Section As String, ByVal KeyName As String, ByVal lpString As String) As Long
         ' Nonzero means the value was written, zero means it failed.
-        WriteINI = WritePrivateProfileString(Section, AppName, lpDefault, Application.StartupPath & "/setting.ini")
+        WriteINI = WritePrivateProfileString(Section, KeyName, lpString, Application.StartupPath & "/setting.ini")
     End Function
 
     Public Function GetFolderSize(ByVal DirPath As String, Optional ByVal IncludeSubFolders As Boolean = True) As Long
